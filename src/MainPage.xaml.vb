@@ -17,7 +17,7 @@ Public NotInheritable Class MainPage
     Dim myPenID As UInt32
     Dim currentContactPoint As Point
     Dim x1, x2, y1, y2 As Double
-    Dim myMapPosition As MapPosition
+    Dim myMapPosition As New MapPosition
 
     Protected Overrides Sub OnNavigatedTo(ByVal e As NavigationEventArgs)
         MyBase.OnNavigatedTo(e)

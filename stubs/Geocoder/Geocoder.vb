@@ -1,0 +1,30 @@
+' Stand-in of the geocoding web API server: answers the q parameter of each request with the coordinates of the longest
+' place name of places.txt that it contains. Usage: Geocoder PORT (listens on 127.0.0.1).
+Module Geocoder
+    Sub Main(args As String())
+        Dim places = File.ReadAllLines(Path.Combine(AppContext.BaseDirectory, "places.txt")).
+            Select(Function(l) l.Split(vbTab)).OrderByDescending(Function(p) p(0).Length).ToList()
+        Dim listener As New TcpListener(IPAddress.Loopback, Integer.Parse(args(0)))
+        listener.Start()
+        Do
+            Using client = listener.AcceptTcpClient(), stream = client.GetStream(), reader As New StreamReader(stream)
+                Dim request = reader.ReadLine()
+                If request Is Nothing Then Continue Do
+                Do While reader.ReadLine() <> ""
+                Loop
+                ' GET http://host/api/?v=1.1&q=... HTTP/1.1, or GET /api/?v=1.1&q=... HTTP/1.1
+                Dim target = request.Split(" "c)(1)
+                Dim q = target.Substring(target.IndexOf("?"c) + 1).Split("&"c).
+                    Where(Function(p) p.StartsWith("q=")).Select(Function(p) WebUtility.UrlDecode(p.Substring(2))).FirstOrDefault()
+                Dim key = String.Concat(If(q, "").Where(Function(c) Not Char.IsWhiteSpace(c)))
+                Dim place = places.FirstOrDefault(Function(p) key.Contains(p(0)))
+                Dim answer = If(place Is Nothing, <result><error>no place found in <%= q %></error></result>,
+                    <result><address><%= q %></address><coordinate><lat><%= place(1) %></lat><lng><%= place(2) %></lng></coordinate></result>)
+                Dim body = Encoding.UTF8.GetBytes(answer.ToString())
+                stream.Write(Encoding.ASCII.GetBytes($"HTTP/1.1 200 OK{vbCrLf}Content-Type: text/xml; charset=utf-8{vbCrLf}" &
+                    $"Content-Length: {body.Length}{vbCrLf}Connection: close{vbCrLf}{vbCrLf}"))
+                stream.Write(body)
+            End Using
+        Loop
+    End Sub
+End Module
