@@ -1,5 +1,4 @@
-' Stand-in of the geocoding web API server: answers the q parameter of each request with the coordinates of the longest
-' place name of places.txt that it contains. Usage: Geocoder PORT (listens on 127.0.0.1).
+' Stand-in of the geocoding web API server on 127.0.0.1:PORT: answers q with the longest place of places.txt that it holds.
 Module Geocoder
     Sub Main(args As String())
         Dim places = File.ReadAllLines(Path.Combine(AppContext.BaseDirectory, "places.txt")).
@@ -12,7 +11,6 @@ Module Geocoder
                 If request Is Nothing Then Continue Do
                 Do While reader.ReadLine() <> ""
                 Loop
-                ' GET http://host/api/?v=1.1&q=... HTTP/1.1, or GET /api/?v=1.1&q=... HTTP/1.1
                 Dim target = request.Split(" "c)(1)
                 Dim q = target.Substring(target.IndexOf("?"c) + 1).Split("&"c).
                     Where(Function(p) p.StartsWith("q=")).Select(Function(p) WebUtility.UrlDecode(p.Substring(2))).FirstOrDefault()

@@ -1,9 +1,8 @@
-' Stand-in of the Windows Runtime's host of a store app: starts the app, loads its .xaml, takes device lines from standard
-' input and prints the screen to standard output, as shared/DESIGN.md describes.
+' Stand-in of the Windows Runtime's host: starts the app, loads its .xaml, reads device lines and prints the screen.
 Namespace Windows.UI.Xaml
     Public Class Window
-        Public Shared Property Current As Window
-        Public Property Content As UIElement
+        Public Shared Current As Window
+        Public Content As UIElement
 
         Public Sub Activate()
             Application.Print(Content, "")
@@ -100,15 +99,15 @@ Namespace Windows.UI.Xaml
             Fill(component, XElement.Load(Path.Combine(AppContext.BaseDirectory, resourceLocator.AbsolutePath.TrimStart("/"c))), component)
         End Sub
 
-        ' Sets the element's attributes and adds its child elements; property elements and {...} values are skipped.
+        ' Sets the element's attributes that name a field (x:Name also the component's member) and adds its child elements.
         Private Shared Sub Fill(component As Object, x As XElement, target As Object)
             For Each a In x.Attributes()
-                If a.Name = XName.Get("Name", "http://schemas.microsoft.com/winfx/2006/xaml") Then
+                Dim f = target.GetType().GetField(a.Name.LocalName)
+                If a.Name.LocalName = "Name" Then
                     target.Name = a.Value
                     component.GetType().GetProperty(a.Value, BindingFlags.Instance Or BindingFlags.NonPublic).SetValue(component, target)
-                ElseIf a.Name.Namespace = XNamespace.None AndAlso Not a.Value.StartsWith("{") Then
-                    Dim p = target.GetType().GetProperty(a.Name.LocalName)
-                    If p IsNot Nothing Then p.SetValue(target, ConvertText(a.Value, p.PropertyType))
+                ElseIf f IsNot Nothing AndAlso Not a.Value.StartsWith("{") Then
+                    f.SetValue(target, ConvertText(a.Value, f.FieldType))
                 End If
             Next
             Dim types = GetType(Application).Assembly
@@ -123,7 +122,7 @@ Namespace Windows.UI.Xaml
 
         Private Shared Function ConvertText(text As String, type As Type) As Object
             If type.IsEnum Then Return [Enum].Parse(type, text)
-            If type Is GetType(Thickness) Then Return New Thickness(text.Split(","c).Select(Function(v) Double.Parse(v, CultureInfo.InvariantCulture)).ToArray())
+            If type Is GetType(Thickness) Then Return New Thickness(text.Split(","c).Select(Function(v) Val(v)).ToArray())
             If type Is GetType(SolidColorBrush) Then Return New SolidColorBrush(GetType(Colors).GetField(text).GetValue(Nothing))
             Return Convert.ChangeType(text, type, CultureInfo.InvariantCulture)
         End Function

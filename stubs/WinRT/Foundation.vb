@@ -1,18 +1,13 @@
-' Stand-in of the Windows Runtime's app model, input and inking types that the app calls, and of the Bing Maps control.
-' Handwriting recognition hands on to tesseract.
+' Stand-in of the Windows Runtime's app model, input and inking, and of the Bing Maps control. Recognition hands on to tesseract.
 Namespace Windows.Foundation
     Public Structure Point
-        Public Property X As Double
-        Public Property Y As Double
+        Public X, Y As Double
     End Structure
 End Namespace
 
 Namespace Windows.UI
     Public Structure Color
-        Public Property A As Byte
-        Public Property R As Byte
-        Public Property G As Byte
-        Public Property B As Byte
+        Public A, R, G, B As Byte
     End Structure
 
     Public Class Colors
@@ -25,7 +20,7 @@ End Namespace
 
 Namespace Windows.ApplicationModel
     Public Class SuspendingEventArgs
-        Public ReadOnly Property SuspendingOperation As New SuspendingOperation
+        Public ReadOnly SuspendingOperation As New SuspendingOperation
     End Class
 
     Public Class SuspendingOperation
@@ -44,15 +39,12 @@ End Namespace
 Namespace Windows.ApplicationModel.Activation
     Public Enum ApplicationExecutionState
         NotRunning
-        Running
-        Suspended
         Terminated
-        ClosedByUser
     End Enum
 
     Public Class LaunchActivatedEventArgs
-        Public Property PreviousExecutionState As ApplicationExecutionState
-        Public Property Arguments As String
+        Public PreviousExecutionState As ApplicationExecutionState
+        Public Arguments As String
     End Class
 End Namespace
 
@@ -66,13 +58,13 @@ End Namespace
 
 Namespace Windows.UI.Input
     Public Class PointerPoint
-        Public Property Position As Point
-        Public Property PointerId As UInteger
-        Public Property Properties As New PointerPointProperties
+        Public Position As Point
+        Public PointerId As UInteger
+        Public ReadOnly Properties As New PointerPointProperties
     End Class
 
     Public Class PointerPointProperties
-        Public Property IsLeftButtonPressed As Boolean
+        Public IsLeftButtonPressed As Boolean
     End Class
 End Namespace
 
@@ -87,13 +79,12 @@ Namespace Windows.UI.Input.Inking
     End Enum
 
     Public Class InkStroke
-        Public Property Selected As Boolean
+        Public Selected As Boolean
         Friend ReadOnly Points As New List(Of Point)
     End Class
 
     Public Class InkRecognizer
-        Public Property Name As String
-        Friend Language As String
+        Public Name, Language As String
     End Class
 
     Public Class InkRecognitionResult
@@ -112,8 +103,7 @@ Namespace Windows.UI.Input.Inking
         Private current As InkStroke
         Private recognizer As InkRecognizer = recognizers(0)
         Private results As IReadOnlyList(Of InkRecognitionResult)
-
-        Public Property Mode As InkManipulationMode
+        Public Mode As InkManipulationMode
 
         Public Sub ProcessPointerDown(point As PointerPoint)
             If Mode = InkManipulationMode.Inking Then current = New InkStroke : current.Points.Add(point.Position)
@@ -152,8 +142,7 @@ Namespace Windows.UI.Input.Inking
 
         ' Draws the strokes 1 px black on white, with a 30 px border, and lets tesseract read the picture.
         Public Function RecognizeAsync(target As InkRecognitionTarget) As Task(Of IReadOnlyList(Of InkRecognitionResult))
-            Dim points = strokes.SelectMany(Function(s) s.Points).ToList()
-            If points.Count = 0 Then Return Task.FromResult(Of IReadOnlyList(Of InkRecognitionResult))({})
+            Dim points = strokes.SelectMany(Function(s) s.Points)
             Dim left = CInt(points.Min(Function(p) p.X)) - 30, top = CInt(points.Min(Function(p) p.Y)) - 30
             Dim width = CInt(points.Max(Function(p) p.X)) + 31 - left, height = CInt(points.Max(Function(p) p.Y)) + 31 - top
             Dim pixels = Enumerable.Repeat(CByte(255), width * height).ToArray()
@@ -169,11 +158,9 @@ Namespace Windows.UI.Input.Inking
             Dim file = Path.GetTempFileName()
             IO.File.WriteAllBytes(file, Text.Encoding.ASCII.GetBytes($"P5 {width} {height} 255{vbLf}").Concat(pixels).ToArray())
             Dim tesseract = Process.Start(New ProcessStartInfo("tesseract", {file, "stdout", "-l", recognizer.Language}) With {.RedirectStandardOutput = True})
-            Dim output = tesseract.StandardOutput.ReadToEnd()
-            tesseract.WaitForExit()
+            Dim words = tesseract.StandardOutput.ReadToEnd().Split(CType(Nothing, Char()), StringSplitOptions.RemoveEmptyEntries)
             IO.File.Delete(file)
-            Return Task.FromResult(Of IReadOnlyList(Of InkRecognitionResult))(
-                output.Split(CType(Nothing, Char()), StringSplitOptions.RemoveEmptyEntries).Select(Function(w) New InkRecognitionResult With {.Text = w}).ToList())
+            Return Task.FromResult(Of IReadOnlyList(Of InkRecognitionResult))(words.Select(Function(w) New InkRecognitionResult With {.Text = w}).ToList())
         End Function
     End Class
 End Namespace
@@ -185,8 +172,7 @@ Namespace Bing.Maps
     End Enum
 
     Public Class Location
-        Public Property Latitude As Double
-        Public Property Longitude As Double
+        Public Latitude, Longitude As Double
 
         Public Sub New(latitude As Double, longitude As Double)
             Me.Latitude = latitude
@@ -196,8 +182,8 @@ Namespace Bing.Maps
 
     Public Class Map
         Inherits Panel
-        Public Property Center As Location
-        Public Property MapType As MapType
+        Public Center As Location
+        Public MapType As MapType
     End Class
 
     Public Class MapLayer

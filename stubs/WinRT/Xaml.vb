@@ -1,5 +1,4 @@
-' Stand-in of the Windows Runtime's XAML elements that the app and its .xaml use: properties and events only, with no
-' layout and no drawing.
+' Stand-in of the Windows Runtime's XAML elements: the members that the app and its .xaml use, with no layout or drawing.
 Namespace Windows.UI.Xaml
     Public Enum Visibility
         Visible
@@ -7,10 +6,7 @@ Namespace Windows.UI.Xaml
     End Enum
 
     Public Structure Thickness
-        Public Property Left As Double
-        Public Property Top As Double
-        Public Property Right As Double
-        Public Property Bottom As Double
+        Public Left, Top, Right, Bottom As Double
 
         ' One value for all sides, two for left-right and top-bottom, or four.
         Public Sub New(ParamArray values As Double())
@@ -37,7 +33,7 @@ Namespace Windows.UI.Xaml
 
     Public Class UIElement
         Inherits DependencyObject
-        Public Property Visibility As Visibility
+        Public Visibility As Visibility
         Public Event PointerPressed(sender As Object, e As PointerRoutedEventArgs)
         Public Event PointerMoved(sender As Object, e As PointerRoutedEventArgs)
         Public Event PointerReleased(sender As Object, e As PointerRoutedEventArgs)
@@ -57,16 +53,15 @@ Namespace Windows.UI.Xaml
 
     Public Class FrameworkElement
         Inherits UIElement
-        Public Property Name As String
-        Public Property Width As Double
-        Public Property Height As Double
-        Public Property Margin As Thickness
+        Public Name As String
+        Public Width, Height As Double
+        Public Margin As Thickness
     End Class
 End Namespace
 
 Namespace Windows.UI.Xaml.Media
     Public Class SolidColorBrush
-        Public Property Color As Color
+        Public Color As Color
 
         Public Sub New(color As Color)
             Me.Color = color
@@ -76,14 +71,14 @@ End Namespace
 
 Namespace Windows.UI.Xaml.Input
     Public Class Pointer
-        Public Property PointerDeviceType As PointerDeviceType = PointerDeviceType.Pen
-        Public Property PointerId As UInteger = 1
+        Public PointerDeviceType As PointerDeviceType = PointerDeviceType.Pen
+        Public PointerId As UInteger = 1
     End Class
 
     Public Class PointerRoutedEventArgs
         Inherits RoutedEventArgs
-        Public Property Pointer As New Pointer
-        Public Property Handled As Boolean
+        Public ReadOnly Pointer As New Pointer
+        Public Handled As Boolean
         Friend Point As PointerPoint
 
         Public Function GetCurrentPoint(relativeTo As UIElement) As PointerPoint
@@ -98,14 +93,14 @@ End Namespace
 
 Namespace Windows.UI.Xaml.Navigation
     Public Class NavigationEventArgs
-        Public Property Parameter As Object
+        Public Parameter As Object
     End Class
 End Namespace
 
 Namespace Windows.UI.Xaml.Controls
     Public Class Page
         Inherits FrameworkElement
-        Public Property Content As UIElement
+        Public Content As UIElement
 
         Protected Friend Overridable Sub OnNavigatedTo(e As NavigationEventArgs)
         End Sub
@@ -113,7 +108,7 @@ Namespace Windows.UI.Xaml.Controls
 
     Public Class Frame
         Inherits FrameworkElement
-        Public Property Content As Object
+        Public Content As Object
 
         Public Function Navigate(sourcePageType As Type, parameter As Object) As Boolean
             Dim page As Page = Activator.CreateInstance(sourcePageType)
@@ -125,8 +120,8 @@ Namespace Windows.UI.Xaml.Controls
 
     Public Class Panel
         Inherits FrameworkElement
-        Public ReadOnly Property Children As New List(Of UIElement)
-        Public Property Background As SolidColorBrush
+        Public ReadOnly Children As New List(Of UIElement)
+        Public Background As SolidColorBrush
     End Class
 
     Public Class Grid
@@ -144,21 +139,21 @@ Namespace Windows.UI.Xaml.Controls
 
     Public Class TextBox
         Inherits FrameworkElement
-        Public Property Text As String = ""
-        Public Property IsReadOnly As Boolean
+        Public Text As String = ""
+        Public IsReadOnly As Boolean
     End Class
 
     Public Class TextBlock
         Inherits FrameworkElement
-        Public Property Text As String = ""
-        Public Property Foreground As SolidColorBrush
-        Public Property FontSize As Double
+        Public Text As String = ""
+        Public Foreground As SolidColorBrush
+        Public FontSize As Double
     End Class
 
     Public Class Button
         Inherits FrameworkElement
-        Public Property Content As Object
-        Public Property IsEnabled As Boolean = True
+        Public Content As Object
+        Public IsEnabled As Boolean = True
         Public Event Click(sender As Object, e As RoutedEventArgs)
 
         Friend Sub PerformClick()
@@ -170,17 +165,13 @@ End Namespace
 Namespace Windows.UI.Xaml.Shapes
     Public Class Shape
         Inherits FrameworkElement
-        Public Property Fill As SolidColorBrush
-        Public Property Stroke As SolidColorBrush
-        Public Property StrokeThickness As Double
+        Public Fill, Stroke As SolidColorBrush
+        Public StrokeThickness As Double
     End Class
 
     Public Class Line
         Inherits Shape
-        Public Property X1 As Double
-        Public Property Y1 As Double
-        Public Property X2 As Double
-        Public Property Y2 As Double
+        Public X1, Y1, X2, Y2 As Double
     End Class
 
     Public Class Ellipse
