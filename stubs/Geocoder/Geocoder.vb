@@ -5,6 +5,7 @@ Module Geocoder
             Select(Function(l) l.Split(vbTab)).OrderByDescending(Function(p) p(0).Length).ToList()
         Dim listener As New TcpListener(IPAddress.Loopback, Integer.Parse(args(0)))
         listener.Start()
+        Console.Error.WriteLine("listening")
         Do
             Using client = listener.AcceptTcpClient(), stream = client.GetStream(), reader As New StreamReader(stream)
                 Dim request = reader.ReadLine()
@@ -18,10 +19,7 @@ Module Geocoder
                 Dim place = places.FirstOrDefault(Function(p) key.Contains(p(0)))
                 Dim answer = If(place Is Nothing, <result><error>no place found in <%= q %></error></result>,
                     <result><address><%= q %></address><coordinate><lat><%= place(1) %></lat><lng><%= place(2) %></lng></coordinate></result>)
-                Dim body = Encoding.UTF8.GetBytes(answer.ToString())
-                stream.Write(Encoding.ASCII.GetBytes($"HTTP/1.1 200 OK{vbCrLf}Content-Type: text/xml; charset=utf-8{vbCrLf}" &
-                    $"Content-Length: {body.Length}{vbCrLf}Connection: close{vbCrLf}{vbCrLf}"))
-                stream.Write(body)
+                stream.Write(Encoding.UTF8.GetBytes($"HTTP/1.1 200 OK{vbCrLf}Content-Type: text/xml; charset=utf-8{vbCrLf}Connection: close{vbCrLf}{vbCrLf}{answer}"))
             End Using
         Loop
     End Sub

@@ -18,7 +18,7 @@ Namespace Windows.UI.Xaml
         Public Shared Sub Start(callback As Func(Of Application))
             Window.Current = New Window
             Dim app = callback()
-            app.OnLaunched(New LaunchActivatedEventArgs With {.Arguments = String.Join(" ", Environment.GetCommandLineArgs().Skip(1))})
+            app.OnLaunched(New LaunchActivatedEventArgs)
             Dim line = Console.ReadLine()
             Do Until line Is Nothing
                 Device(line.Split(" "c, 3))
@@ -38,11 +38,8 @@ Namespace Windows.UI.Xaml
                 Case "type"
                     If Not target.IsReadOnly Then target.Text = rest
                 Case "tap"
-                    If TypeOf target Is Map AndAlso rest <> "" Then
-                        target = DirectCast(target, Map).Children.LastOrDefault(
-                            Function(c) c.Visibility = Visibility.Visible AndAlso PositionOf(c) IsNot Nothing AndAlso
-                                Math.Abs(PositionOf(c).Latitude - Val(a(0))) < 0.001 AndAlso Math.Abs(PositionOf(c).Longitude - Val(a(1))) < 0.001)
-                    End If
+                    If rest <> "" Then target = DirectCast(target, Map).Children.LastOrDefault(Function(c) c.Visibility = Visibility.Visible AndAlso
+                        PositionOf(c) IsNot Nothing AndAlso Math.Max(Math.Abs(PositionOf(c).Latitude - Val(a(0))), Math.Abs(PositionOf(c).Longitude - Val(a(1)))) < 0.001)
                     DirectCast(target, UIElement)?.Raise("tap", New TappedRoutedEventArgs)
                 Case Else
                     Dim point As New PointerPoint With {.Position = New Point With {.X = Val(a(0)), .Y = Val(a(1))}, .PointerId = 1}

@@ -8,7 +8,6 @@ Namespace Windows.UI.Xaml
     Public Structure Thickness
         Public Left, Top, Right, Bottom As Double
 
-        ' One value for all sides, two for left-right and top-bottom, or four.
         Public Sub New(ParamArray values As Double())
             Left = values(0)
             Top = values(1 Mod values.Length)
