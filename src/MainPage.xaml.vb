@@ -146,10 +146,19 @@ Public NotInheritable Class MainPage
         Next
 
         'Web API
-        Dim url As String = String.Format("http://www.geocoding.jp/api/?v=1.1&q={0}", TextBox1.Text)
+        Dim url As String = String.Format("http://www.geocoding.jp/api/?v=1.1&q={0}", Uri.EscapeDataString(TextBox1.Text))
         Dim client As New Http.HttpClient()
         Dim xmlContent As Task(Of String) = client.GetStringAsync(New Uri(url, UriKind.Absolute))
-        Dim testContent As String = xmlContent.Result
+        Dim testContent As String
+        Try
+            testContent = Await xmlContent
+        Catch ex As Exception
+            ' No answer, no map: back to the ink, as Back does.
+            backButton_Click(sender, e)
+            Return
+        Finally
+            client.Dispose()
+        End Try
         Dim xmlObj As XElement = XElement.Parse(testContent)
 
         'Data for Map

@@ -16,6 +16,7 @@ Namespace Windows.UI.Xaml
         End Sub
 
         Public Shared Sub Start(callback As Func(Of Application))
+            Threading.SynchronizationContext.SetSynchronizationContext(dispatcher)
             Window.Current = New Window
             Dim app = callback()
             app.OnLaunched(New LaunchActivatedEventArgs)
@@ -26,6 +27,22 @@ Namespace Windows.UI.Xaml
             Loop
             app.SuspendingEvent?.Invoke(app, New SuspendingEventArgs)
         End Sub
+
+        Private Shared ReadOnly dispatcher As New UIThread
+
+        ' The UI thread's context: the host prints once every Async Sub has ended.
+        Private Class UIThread
+            Inherits Threading.SynchronizationContext
+            Friend Running As Integer
+
+            Public Overrides Sub OperationStarted()
+                Running += 1
+            End Sub
+
+            Public Overrides Sub OperationCompleted()
+                Running -= 1
+            End Sub
+        End Class
 
         ' TARGET ACTION [A B]: one device line.
         Private Shared Sub Device(words As String())
@@ -47,6 +64,7 @@ Namespace Windows.UI.Xaml
                     DirectCast(target, UIElement).Raise(words(1), New PointerRoutedEventArgs With {.Point = point})
                     Return
             End Select
+            Threading.SpinWait.SpinUntil(Function() dispatcher.Running = 0)
             Print(Window.Current.Content, "")
         End Sub
 
@@ -119,7 +137,7 @@ Namespace Windows.UI.Xaml
 
         Private Shared Function ConvertText(text As String, type As Type) As Object
             If type.IsEnum Then Return [Enum].Parse(type, text)
-            If type Is GetType(Thickness) Then Return New Thickness(text.Split(","c).Select(Function(v) Val(v)).ToArray())
+            If type Is GetType(Thickness) Then Return New Thickness
             If type Is GetType(SolidColorBrush) Then Return New SolidColorBrush(GetType(Colors).GetField(text).GetValue(Nothing))
             Return Convert.ChangeType(text, type, CultureInfo.InvariantCulture)
         End Function

@@ -11,10 +11,7 @@ Namespace Windows.UI
     End Structure
 
     Public Class Colors
-        Public Shared ReadOnly Red As New Color With {.A = 255, .R = 255}
-        Public Shared ReadOnly Crimson As New Color With {.A = 255, .R = 220, .G = 20, .B = 60}
-        Public Shared ReadOnly Navy As New Color With {.A = 255, .B = 128}
-        Public Shared ReadOnly White As New Color With {.A = 255, .R = 255, .G = 255, .B = 255}
+        Public Shared ReadOnly Red, Crimson, Navy, White As Color
     End Class
 End Namespace
 
@@ -102,7 +99,6 @@ Namespace Windows.UI.Input.Inking
         Private ReadOnly strokes As New List(Of InkStroke)
         Private current As InkStroke
         Private recognizer As InkRecognizer = recognizers(0)
-        Private results As IReadOnlyList(Of InkRecognitionResult)
         Public Mode As InkManipulationMode
 
         Public Sub ProcessPointerDown(point As PointerPoint)
@@ -137,7 +133,6 @@ Namespace Windows.UI.Input.Inking
         End Sub
 
         Public Sub UpdateRecognitionResults(results As IReadOnlyList(Of InkRecognitionResult))
-            Me.results = results
         End Sub
 
         ' Draws the strokes 1 px black on white, with a 30 px border, and lets tesseract read the picture.

@@ -6,13 +6,7 @@ Namespace Windows.UI.Xaml
     End Enum
 
     Public Structure Thickness
-        Public Left, Top, Right, Bottom As Double
-
-        Public Sub New(ParamArray values As Double())
-            Left = values(0)
-            Top = values(1 Mod values.Length)
-            Right = values(2 Mod values.Length)
-            Bottom = values(3 Mod values.Length)
+        Public Sub New(uniformLength As Double)
         End Sub
     End Structure
 
@@ -60,10 +54,7 @@ End Namespace
 
 Namespace Windows.UI.Xaml.Media
     Public Class SolidColorBrush
-        Public Color As Color
-
         Public Sub New(color As Color)
-            Me.Color = color
         End Sub
     End Class
 End Namespace
