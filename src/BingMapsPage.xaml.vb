@@ -27,7 +27,7 @@ Partial Public NotInheritable Class BingMapsPage
         Dim paramData = CType(e.Parameter, MapPosition)
 
         Dim latitude As String = paramData.myLatitude
-        Dim longitude As String = paramData.myLogitude
+        Dim longitude As String = paramData.myLongitude
         Dim address As String = paramData.myAddress
         ' The string coordinates are converted implicitly to Double, so text that is not numeric
         ' throws here.

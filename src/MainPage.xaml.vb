@@ -163,7 +163,7 @@ Public NotInheritable Class MainPage
 
         'Data for Map
         myMapPosition.myLatitude = xmlObj...<coordinate>.<lat>.Value
-        myMapPosition.myLogitude = xmlObj...<coordinate>.<lng>.Value
+        myMapPosition.myLongitude = xmlObj...<coordinate>.<lng>.Value
         myMapPosition.myAddress = TextBox1.Text
         myFrame.Navigate(GetType(BingMapsPage), myMapPosition)
 
