@@ -16,7 +16,6 @@ Public NotInheritable Class MainPage
     Dim myInkManager As New InkManager
     Dim myPenID As UInt32
     Dim currentContactPoint As Point
-    Dim x1, x2, y1, y2 As Double
     Dim myMapPosition As New MapPosition
 
     Protected Overrides Sub OnNavigatedTo(ByVal e As NavigationEventArgs)
@@ -56,16 +55,12 @@ Public NotInheritable Class MainPage
             clearButton.IsEnabled = True
             Dim ptrPt As PointerPoint = e.GetCurrentPoint(myCanvas)
             currentContactPoint = ptrPt.Position
-            x1 = prevContactPoint.X
-            y1 = prevContactPoint.Y
-            x2 = currentContactPoint.X
-            y2 = currentContactPoint.Y
 
             Dim line As New Line() With {
-                .X1 = x1,
-                .Y1 = y1,
-                .X2 = x2,
-                .Y2 = y2,
+                .X1 = prevContactPoint.X,
+                .Y1 = prevContactPoint.Y,
+                .X2 = currentContactPoint.X,
+                .Y2 = currentContactPoint.Y,
                 .StrokeThickness = 5.0,
                 .Stroke = New SolidColorBrush(Windows.UI.Colors.Red)
                 }
@@ -125,7 +120,7 @@ Public NotInheritable Class MainPage
         Dim index2 As Integer
         For index2 = 0 To recoList.Count - 1
             ' If no installed recognizer has this name, the current default recognizer is kept.
-            If recognizerName = recoList(index2).Name = True Then
+            If recognizerName = recoList(index2).Name Then
                 myInkManager.SetDefaultRecognizer(recoList(index2))
             End If
         Next
@@ -148,10 +143,9 @@ Public NotInheritable Class MainPage
         'Web API
         Dim url As String = String.Format("http://www.geocoding.jp/api/?v=1.1&q={0}", Uri.EscapeDataString(TextBox1.Text))
         Dim client As New Http.HttpClient()
-        Dim xmlContent As Task(Of String) = client.GetStringAsync(New Uri(url, UriKind.Absolute))
         Dim testContent As String
         Try
-            testContent = Await xmlContent
+            testContent = Await client.GetStringAsync(New Uri(url, UriKind.Absolute))
         Catch ex As Exception
             ' No answer, no map: back to the ink, as Back does.
             backButton_Click(sender, e)
