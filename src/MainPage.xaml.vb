@@ -42,7 +42,7 @@ Public NotInheritable Class MainPage
                 myPenID = ptrPt.PointerId
                 e.Handled = True
             End If
-        Catch Exception As Exception
+        Catch ex As Exception
 
         End Try
     End Sub
@@ -143,9 +143,9 @@ Public NotInheritable Class MainPage
         'Web API
         Dim url As String = String.Format("http://www.geocoding.jp/api/?v=1.1&q={0}", Uri.EscapeDataString(TextBox1.Text))
         Dim client As New Http.HttpClient()
-        Dim testContent As String
+        Dim xmlText As String
         Try
-            testContent = Await client.GetStringAsync(New Uri(url, UriKind.Absolute))
+            xmlText = Await client.GetStringAsync(New Uri(url, UriKind.Absolute))
         Catch ex As Exception
             ' No answer, no map: back to the ink, as Back does.
             backButton_Click(sender, e)
@@ -153,7 +153,7 @@ Public NotInheritable Class MainPage
         Finally
             client.Dispose()
         End Try
-        Dim xmlObj As XElement = XElement.Parse(testContent)
+        Dim xmlObj As XElement = XElement.Parse(xmlText)
 
         'Data for Map
         myMapPosition.myLatitude = xmlObj...<coordinate>.<lat>.Value
